@@ -40,10 +40,16 @@ Partial Class start
     'TableLayoutPanel1
     '
     resources.ApplyResources(Me.TableLayoutPanel1, "TableLayoutPanel1")
+    Me.TableLayoutPanel1.ColumnCount = 2
+    Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 56.0!))
+    Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
     Me.TableLayoutPanel1.Controls.Add(Me.BgPanel1, 0, 0)
     Me.TableLayoutPanel1.Controls.Add(Me.TableLayoutPanel2, 1, 0)
     Me.TableLayoutPanel1.Controls.Add(Me.TableLayoutPanel3, 1, 1)
     Me.TableLayoutPanel1.Name = "TableLayoutPanel1"
+    Me.TableLayoutPanel1.RowCount = 2
+    Me.TableLayoutPanel1.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
+    Me.TableLayoutPanel1.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Absolute, 30.0!))
     '
     'BgPanel1
     '
@@ -64,9 +70,14 @@ Partial Class start
     '
     Me.TableLayoutPanel2.BackColor = System.Drawing.SystemColors.ControlDark
     resources.ApplyResources(Me.TableLayoutPanel2, "TableLayoutPanel2")
+    Me.TableLayoutPanel2.ColumnCount = 1
+    Me.TableLayoutPanel2.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
     Me.TableLayoutPanel2.Controls.Add(Me.ApplicationTitle, 0, 1)
     Me.TableLayoutPanel2.Controls.Add(Me.rtbText, 0, 0)
     Me.TableLayoutPanel2.Name = "TableLayoutPanel2"
+    Me.TableLayoutPanel2.RowCount = 2
+    Me.TableLayoutPanel2.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
+    Me.TableLayoutPanel2.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Absolute, 40.0!))
     '
     'ApplicationTitle
     '
@@ -87,9 +98,14 @@ Partial Class start
     '
     Me.TableLayoutPanel3.BackColor = System.Drawing.SystemColors.ControlDark
     resources.ApplyResources(Me.TableLayoutPanel3, "TableLayoutPanel3")
+    Me.TableLayoutPanel3.ColumnCount = 2
+    Me.TableLayoutPanel3.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
+    Me.TableLayoutPanel3.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 130.0!))
     Me.TableLayoutPanel3.Controls.Add(Me.Version, 0, 0)
     Me.TableLayoutPanel3.Controls.Add(Me.chkCloseIfFinished, 1, 0)
     Me.TableLayoutPanel3.Name = "TableLayoutPanel3"
+    Me.TableLayoutPanel3.RowCount = 1
+    Me.TableLayoutPanel3.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
     '
     'Version
     '
