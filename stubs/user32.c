@@ -1,5 +1,5 @@
 /* Stand-in for the two user32 calls that the splash screen and its loading program make, for
- * Mono on Linux, where there is no user32. Each part's App.config maps user32.dll to this
+ * Mono on Linux, where there is no user32. The App.config of each of the two maps user32.dll to this
  * libuser32.so; Windows ignores that map and uses its own user32.
  * RegisterWindowMessageA gives the same number, in 0xC000 to 0xFFFF, for the same string in every
  * process. BroadcastSystemMessage posts the message to every window of the X display the way
