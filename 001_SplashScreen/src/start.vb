@@ -5,16 +5,16 @@ Public NotInheritable Class start
 
   ''' <summary>
   ''' Explicit layout places the four Byte fields over the same four bytes as Value, so writing
-  ''' Value lets each byte be read on its own; Red sits at offset 0, the lowest byte of Value on a
-  ''' little-endian machine.
+  ''' Value lets each byte be read on its own; Blue sits at offset 0, the lowest byte of Value on a
+  ''' little-endian machine, and Red at offset 2.
   ''' </summary>
   <StructLayout(LayoutKind.Explicit)>
   Public Structure ARGBColor
-    <FieldOffset(0)>
+    <FieldOffset(2)>
     Public Red As Byte
     <FieldOffset(1)>
     Public Green As Byte
-    <FieldOffset(2)>
+    <FieldOffset(0)>
     Public Blue As Byte
     <FieldOffset(3)>
     Public Alpha As Byte

@@ -17,22 +17,23 @@ Public Class Processes
 	Private Const TH32CS_INHERIT As Long = &H80000000
 
 
+	<StructLayout(LayoutKind.Sequential, CharSet:=CharSet.Ansi)>
 	Private Structure PROCESSENTRY32
-		Dim dwSize As Long
-		Dim cntUsage As Long
-		Dim th32ProcessID As Long
-		Dim th32DefaultHeapID As Long
-		Dim th32ModuleID As Long
-		Dim cntThreads As Long
-		Dim th32ParentProcessID As Long
-		Dim pcPriClassBase As Long
-		Dim dwFlags As Long
-		Dim szExeFile As String
+		Dim dwSize As Integer
+		Dim cntUsage As Integer
+		Dim th32ProcessID As Integer
+		Dim th32DefaultHeapID As IntPtr
+		Dim th32ModuleID As Integer
+		Dim cntThreads As Integer
+		Dim th32ParentProcessID As Integer
+		Dim pcPriClassBase As Integer
+		Dim dwFlags As Integer
+		<MarshalAs(UnmanagedType.ByValArray, SizeConst:=MAX_PATH)> Dim szExeFile() As Char
 	End Structure
-	Private Declare Function CloseHandle Lib "kernel32" (ByVal hObject As Long) As Long
-	Private Declare Function CreateToolhelp32Snapshot Lib "kernel32" (ByVal dwFlags As Long, ByVal th32ProcessID As Long) As Long
-	Private Declare Function Process32First Lib "kernel32" (ByVal hSnapshot As Long, ByVal lppe As PROCESSENTRY32) As Long
-	Private Declare Function Process32Next Lib "kernel32" (ByVal hSnapshot As Long, ByVal lppe As PROCESSENTRY32) As Long
+	Private Declare Function CloseHandle Lib "kernel32" (ByVal hObject As IntPtr) As Integer
+	Private Declare Function CreateToolhelp32Snapshot Lib "kernel32" (ByVal dwFlags As Integer, ByVal th32ProcessID As Integer) As IntPtr
+	Private Declare Function Process32First Lib "kernel32" (ByVal hSnapshot As IntPtr, ByRef lppe As PROCESSENTRY32) As Integer
+	Private Declare Function Process32Next Lib "kernel32" (ByVal hSnapshot As IntPtr, ByRef lppe As PROCESSENTRY32) As Integer
 
 	''' <summary>
 	''' Takes a snapshot and walks it from Process32First until Process32Next returns 0, trimming
@@ -40,11 +41,11 @@ Public Class Processes
 	''' empty list.
 	''' </summary>
 	Public Function getProcessesExe() As ArrayList
-		Dim hSnapShot As Long
+		Dim hSnapShot As IntPtr
 		Dim bContinue As Long
 		Dim uProcess As PROCESSENTRY32
 		Dim processes As New ArrayList()
-		uProcess.dwSize = Len(uProcess)
+		uProcess.dwSize = Marshal.SizeOf(uProcess)
 		hSnapShot = CreateToolhelp32Snapshot(TH32CS_SNAPALL, 0)
 		If Not hSnapShot = 0 Then
 			bContinue = Process32First(hSnapShot, uProcess)

@@ -75,10 +75,14 @@ Public Class frmStart
 	End Function
 
 	''' <summary>
-	''' Returns True only when major ≥ 5, minor ≥ 1 and the service pack major is at least 2. For
-	''' example, 5.1 with "3.0" passes. An empty service pack string makes Integer.Parse throw.
+	''' Returns True for any major version above 5, and for 5.x when minor ≥ 1 and the service pack
+	''' major is at least 2. For example, 5.1 with "3.0" passes. An empty service pack string makes
+	''' Integer.Parse throw.
 	''' </summary>
 	Public Shared Function isWinXP_SP2orHigher() As Boolean
+		If (Environment.OSVersion.Version.Major > 5) Then
+			Return True
+		End If
 		If (Environment.OSVersion.Version.Major >= 5) Then
 			If (Environment.OSVersion.Version.Minor >= 1) Then
 				Dim servicePack = GetServicePack()
