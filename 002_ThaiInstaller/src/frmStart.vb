@@ -26,12 +26,12 @@ Public Class frmStart
 	Const START_HELP As String = "thaish"
 	Const START_HELP_EXT As String = ".exe"
 	Private Shared dotNetPath As New System.Text.StringBuilder(1024)
-	Private Shared v As String = System.Reflection.Assembly.GetEntryAssembly().FullName.Substring(System.Reflection.Assembly.GetEntryAssembly().FullName.IndexOf("ersion=") + ("ersion=").Length, 4).Replace(".", "")
+	Private Shared version As String = System.Reflection.Assembly.GetEntryAssembly().FullName.Substring(System.Reflection.Assembly.GetEntryAssembly().FullName.IndexOf("ersion=") + ("ersion=").Length, 4).Replace(".", "")
 	''' <summary>
 	''' Per-version settings folder, such as ...\EasyThai\12, so different versions keep separate
 	''' settings and data files.
 	''' </summary>
-	Private Shared SettingsPath As String = System.IO.Path.Combine(System.Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData), "EasyThai\" & v)
+	Private Shared SettingsPath As String = System.IO.Path.Combine(System.Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData), "EasyThai\" & version)
 	Private Shared settingsFile As String = "settings.xml"
 	Private Shared licFile As String = "dictionary.dictionary.lic"
 
@@ -179,7 +179,7 @@ Public Class frmStart
 
 					'startup link for all users
 					Try
-						Dim tmp = special.fGetSpecialFolderLocation(24, 0)
+						Dim tmp = special.fGetSpecialFolderLocation(Environment.SpecialFolder.CommonStartup, 0)
 						System.IO.File.Delete(System.IO.Path.Combine(tmp, "thaish.lnk"))
 
 					Catch ex As Exception
@@ -277,7 +277,7 @@ Public Class frmStart
 	''' </summary>
 	Private Shared Sub runNgen(ByVal assemblyPath As String)
 		Dim p As System.Diagnostics.Process
-		Dim psi As New System.Diagnostics.ProcessStartInfo(dotNetPath.ToString & "ngen.exe", " " & Chr(34) & assemblyPath & Chr(34))
+		Dim psi As New System.Diagnostics.ProcessStartInfo(dotNetPath.ToString & "ngen.exe", " " & ControlChars.Quote & assemblyPath & ControlChars.Quote)
 		psi.WindowStyle = ProcessWindowStyle.Hidden
 		Try
 			p = System.Diagnostics.Process.Start(psi)
@@ -353,9 +353,9 @@ Public Class frmStart
 	''' becomes C:_App) and posts it to applications, skipping the current task.
 	''' </summary>
 	Private Shared Sub TellFormsToClose()
-		Dim fm As String
-		fm = System.IO.Path.GetDirectoryName(Application.ExecutablePath).Replace("\", "_")
-		Dim ctm As Integer = ApiCallsClass.RegisterWindowMessage(fm)
+		Dim messageName As String
+		messageName = System.IO.Path.GetDirectoryName(Application.ExecutablePath).Replace("\", "_")
+		Dim message As Integer = ApiCallsClass.RegisterWindowMessage(messageName)
 		Const BSM_APPLICATION As Integer = 8
 		Const BSF_IGNORECURRENTTASK As Integer = &H2
 		Const BSF_POSTMESSAGE As Integer = &H10
@@ -368,7 +368,7 @@ Public Class frmStart
 		Recp = BSM_APPLICATION
 		Dim ret As Integer
 
-		ret = ApiCallsClass.BroadcastSystemMessage(uFlags, Recp, ctm, 0, 0)
+		ret = ApiCallsClass.BroadcastSystemMessage(uFlags, Recp, message, 0, 0)
 
 	End Sub
 
