@@ -1,6 +1,6 @@
 ''' <summary>
-''' Jobs 1 and 3 run the splash screen's own main on the test thread; job 2 runs SplashScreen.exe and
-''' the loading-program stand-in as processes, as the README starts them.
+''' Most tests run the splash screen's own main on the test thread; the loading-program test runs
+''' SplashScreen.exe and the loading-program stand-in as processes, as the README starts them.
 ''' </summary>
 Public Class SplashTests
 

@@ -186,8 +186,8 @@ Public NotInheritable Class start
   ''' underscore. MyBase.WndProc is always called, so normal message handling goes on.
   ''' </summary>
   Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
-    Dim s As String = System.IO.Path.GetDirectoryName(Application.ExecutablePath).Replace("\", "_")
-    Dim msg As Integer = RegisterWindowMessage(s)
+    Dim messageName As String = System.IO.Path.GetDirectoryName(Application.ExecutablePath).Replace("\", "_")
+    Dim msg As Integer = RegisterWindowMessage(messageName)
     If m.Msg = msg Then
       MainFormMessageReceived = True
       If chkCloseIfFinished.Checked Then
